@@ -40,6 +40,7 @@ Module TraceApplication
 
 
     Sub main()
+        Application.Run(New frmLog())
     End Sub
 
 
