@@ -2,19 +2,14 @@
 
 Public Class FormTests
 
-    Private Shared Function ShownForm() As frmLog
-        Dim form As New frmLog()
-        form.Show()
-        Return form
-    End Function
-
-    Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
-        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, New Object() {e})
+    <Fact>
+    Public Sub StartShowsTitleAndRegistersAtAgent()
+        Using agent As New TestAgent()
+            Dim form = ShownForm()
+            Assert.Equal("RemoteAgent Server Trace Utility", form.Text)
+            Assert.Equal("TRACESTART", agent.Receive())
+        End Using
     End Sub
-
-    Private Shared Function Column(ByVal form As frmLog, ByVal index As Integer) As String()
-        Return form.lViewLog1.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(index).Text).ToArray()
-    End Function
 
     <Fact>
     Public Sub ColumnClickSortsAscendingThenDescending()
