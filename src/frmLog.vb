@@ -150,6 +150,8 @@ Public Class frmLog
             ' hidden, so this context menu is the only way to reach Copy.
             contextitem.MenuItems.Add(amnuitem.CloneMenu)
         Next
+        ' Under Mono, hiding the File menu hides its items too; Copy is shown as on .NET.
+        contextitem.MenuItems(MenuItemCopy.Index).Visible = True
         Me.ContextMenu = contextitem
 
         ' Sets the shared form reference that addLog writes through.
