@@ -33,6 +33,7 @@ Friend Module Helpers
 
     ''' <summary>A frmLog shown as the start shows it: its Load registers it at the agent.</summary>
     Public Function ShownForm() As frmLog
+        TraceApplication.boolUDPDatareceived = False
         Dim form As New frmLog()
         form.Show()
         Return form
