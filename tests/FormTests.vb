@@ -154,7 +154,20 @@ Public Class FormTests
         Assert.True(form.TabPage2.Enabled)
         Dim journal = IO.Path.GetTempFileName()
         IO.File.WriteAllLines(journal, {"encryptcaijn", "ENCRYPTcaijn", "  plain line  "})
-        ' Answers the open dialog as a user does: the file name typed, then Open.
+        form.TabControl1.SelectedIndex = 1
+        OpenJournal(form, journal)
+        Assert.Equal("hello" & vbCrLf & "hello" & vbCrLf & "plain line" & vbCrLf, form.txtJournal.Text)
+        Assert.Equal("Lines: 3", form.lblLines.Text)
+        Assert.Equal(journal, form.lblJournal.Text)
+        Using locked = IO.File.Open(journal, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None)
+            OpenJournal(form, journal)
+        End Using
+        Assert.StartsWith("Error: ", form.lblJournal.Text)
+        IO.File.Delete(journal)
+    End Sub
+
+    ''' <summary>Opens the journal as a user does: Open Journal..., the file name typed, then Open.</summary>
+    Private Shared Sub OpenJournal(ByVal form As frmLog, ByVal journal As String)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
@@ -165,11 +178,7 @@ Public Class FormTests
                                    CType(dialog.AcceptButton, Button).PerformClick()
                                End Sub
         timer.Start()
-        form.TabControl1.SelectedIndex = 1
         form.cmdDecryptJournal.PerformClick()
-        Assert.Equal("hello" & vbCrLf & "hello" & vbCrLf & "plain line" & vbCrLf, form.txtJournal.Text)
-        Assert.Equal("Lines: 3", form.lblLines.Text)
-        Assert.Equal(journal, form.lblJournal.Text)
     End Sub
 
     <Fact>
