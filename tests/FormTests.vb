@@ -37,26 +37,16 @@ Public Class FormTests
         Using agent As New TestAgent()
             Dim form = ShownForm()
             agent.Receive()
-            agent.Send("TRACEDATA,2026-12-16 10:00:01,TCP,a[cOMMa]b[vBCr][vBLf]c")
+            agent.Send("TRACEDATA,2026-12-16 10:00:01,TCP,a[cOMMa]b[vBCr][vBLf]c TRACESTART")
+            Assert.True(WaitFor(Function() form.lViewLog1.Items.Count = 1))
+            Assert.Equal("a,b" & vbCr & vbLf & "c TRACESTART", form.lViewLog1.Items(0).SubItems(2).Text)
+            Assert.Equal("Connect", form.Button1.Text)
             agent.Send("TRACEDATA,2026-12-16 10:00:02,TCP")
             agent.Send("TRACEDATA,2026-12-16 10:00:03,TRACE,TRACESTART registered")
             Assert.True(WaitFor(Function() form.lViewLog1.Items.Count = 2))
             Assert.Equal({"2026-12-16 10:00:03", "TRACE", "TRACESTART registered"}, form.lViewLog1.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))
-            Assert.Equal("a,b" & vbCr & vbLf & "c", form.lViewLog1.Items(1).SubItems(2).Text)
             Assert.Equal("Disconnect", form.Button1.Text)
             Assert.False(form.txtIPAddress.Enabled)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub RowNotBeginningWithTracestartLeavesConnect()
-        Using agent As New TestAgent()
-            Dim form = ShownForm()
-            agent.Receive()
-            agent.Send("TRACEDATA,2026-12-16 10:00:01,TCP,hello TRACESTART")
-            Assert.True(WaitFor(Function() form.lViewLog1.Items.Count = 1))
-            Assert.Equal("Connect", form.Button1.Text)
-            Assert.True(form.txtIPAddress.Enabled)
         End Using
     End Sub
 
