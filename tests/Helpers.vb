@@ -31,7 +31,7 @@ End Class
 
 Friend Module Helpers
 
-    ''' <summary>A frmLog shown as the start shows it: its Load registers it at the agent.</summary>
+    ''' <summary>A frmLog shown as the start shows it, the connected flag as at a fresh start; its Load registers it at the agent.</summary>
     Public Function ShownForm() As frmLog
         TraceApplication.boolUDPDatareceived = False
         Dim form As New frmLog()
