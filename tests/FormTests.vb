@@ -21,7 +21,8 @@ Public Class FormTests
             Dim form = ShownForm()
             agent.Receive()
             agent.Send("TRACEDATA,2026-12-16 10:00:00,TRACE,TRACESTART registered")
-            Assert.True(WaitFor(Function() form.Button1.Text = "Disconnect"))
+            Assert.True(WaitFor(Function() Not form.txtIPAddress.Enabled))
+            Assert.Equal("Disconnect", form.Button1.Text)
             form.Button1.PerformClick()
             Assert.Equal("TRACESTOP", agent.Receive())
             Assert.Equal("Connect", form.Button1.Text)
@@ -45,8 +46,8 @@ Public Class FormTests
             agent.Send("TRACEDATA,2026-12-16 10:00:03,TRACE,TRACESTART registered")
             Assert.True(WaitFor(Function() form.lViewLog1.Items.Count = 2))
             Assert.Equal({"2026-12-16 10:00:03", "TRACE", "TRACESTART registered"}, form.lViewLog1.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))
+            Assert.True(WaitFor(Function() Not form.txtIPAddress.Enabled))
             Assert.Equal("Disconnect", form.Button1.Text)
-            Assert.False(form.txtIPAddress.Enabled)
         End Using
     End Sub
 
