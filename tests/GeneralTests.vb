@@ -79,6 +79,10 @@ Public Class GeneralTests
 
     <Fact>
     Public Sub JournalDiffDateAndDecrypt()
+        ' Starts early in a second, so that no second boundary falls between the two readings of the clock.
+        While Now.Millisecond > 500
+            Threading.Thread.Sleep(10)
+        End While
         Assert.Equal("00:00:30", clsGeneral.journal_getdiffdate(CStr(Now.AddSeconds(-30))))
         Assert.Equal("-----", clsGeneral.journal_getdiffdate(CStr(Now.AddHours(1))))
         Assert.Equal("fedcbf", clsGeneral.decrypt("aaaaaa"))
