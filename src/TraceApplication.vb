@@ -57,15 +57,17 @@ Module TraceApplication
         EndpointServer = Nothing
         ' The agent listens on the fixed port 2621.
         EndpointServer = New IPEndPoint(myIP, 2621)
-        receivingUdpClient = Nothing
-        UDPReplyThread = Nothing
 
         Dim StringByte() As Byte
+        ' The previous receive thread and its client are stopped before new ones are made.
         Try
             UDPReplyThread.Abort()
+            receivingUdpClient.Close()
         Catch
 
         End Try
+        receivingUdpClient = Nothing
+        UDPReplyThread = Nothing
 
         receivingUdpClient = New UdpClient()
         UDPReplyThread = New Thread(AddressOf UDPReply)

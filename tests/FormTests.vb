@@ -23,8 +23,10 @@ Public Class FormTests
             agent.Send("TRACEDATA,2026-12-16 10:00:00,TRACE,TRACESTART registered")
             Assert.True(WaitFor(Function() Not form.txtIPAddress.Enabled))
             Assert.Equal("Disconnect", form.Button1.Text)
+            Dim receiver = TraceApplication.UDPReplyThread
             form.Button1.PerformClick()
             Assert.Equal("TRACESTOP", agent.Receive())
+            Assert.True(WaitFor(Function() Not receiver.IsAlive))
             Assert.Equal("Connect", form.Button1.Text)
             Assert.True(form.txtIPAddress.Enabled)
             form.txtIPAddress.Text = "300.1.2.3"
