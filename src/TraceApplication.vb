@@ -106,7 +106,8 @@ Module TraceApplication
                     Case "TRACEDATA"
                         ' The log entry is added before the check below, so a datagram with
                         ' fewer than four fields is still logged.
-                        gobjfrmLog.addLog(xParts)
+                        ' The form's controls are changed on the form's own thread.
+                        gobjfrmLog.Invoke(New MethodInvoker(Sub() gobjfrmLog.addLog(xParts)))
                         ' a log from remoteagent : inform user, if "Trace connected" fist log message
                         Try
                             If boolUDPDatareceived = False Then
@@ -115,8 +116,10 @@ Module TraceApplication
                                 If Left(xParts(3), 10) = "TRACESTART" Then
                                     'first dgram , set trace connected true
                                     boolUDPDatareceived = True
-                                    gobjfrmLog.Button1.Text = "Disconnect"
-                                    gobjfrmLog.txtIPAddress.Enabled = False
+                                    gobjfrmLog.Invoke(New MethodInvoker(Sub()
+                                                                            gobjfrmLog.Button1.Text = "Disconnect"
+                                                                            gobjfrmLog.txtIPAddress.Enabled = False
+                                                                        End Sub))
                                 End If
                             End If
                         Catch exfirst As Exception
