@@ -38,8 +38,8 @@ Public Class clsGeneral
 
         arrTXT = Split(strhostname, ".")
 
-        ' Is it an IP-Address
-        If UBound(arrTXT) = 3 Then 'IP-Address
+        ' Is it an IP-Address: four parts, all of them digits
+        If UBound(arrTXT) = 3 AndAlso IsNumeric(Replace(strhostname, ".", "")) Then 'IP-Address
             getIPAddress = Trim(strhostname)
         Else
             getIPAddress = "0.0.0.0"
