@@ -439,13 +439,9 @@ DefaultExit:
         ' A start time in the future returns the placeholder instead of a time.
         If antwort < 0 Then Return "-----"
 
-        result = TimeSerial(0, 0, antwort)
-
-        ' With a 12-hour time format, 30 seconds shows as "12:00:30 AM". The leading "12" becomes
-        ' "00" and the AM/PM suffix is cut, which leaves "00:00:30".
-        If Left(result, 2) = "12" Then result = "00" & Right(result, Len(result) - 2)
-
-        If UCase(Right(result, 1)) = "M" Then result = Left(result, Len(result) - 2)
+        ' Whole hours, then minutes and seconds, whatever the time format: 30 seconds give
+        ' "00:00:30", 25 hours "25:00:00".
+        result = Format(Int(antwort / 3600), "00") & Format(TimeSerial(0, 0, antwort), ":mm:ss")
 
         Return Trim(result)
 
