@@ -493,13 +493,13 @@ DefaultExit:
     End Function
 
     ' --- Motorola to Intel
-    Public Shared Function string2dec(ByVal strInput As String) As Integer
+    Public Shared Function string2dec(ByVal strInput As String) As Long
 
         On Error Resume Next
 
         Dim dummy As Integer
-        Dim mult As Double
-        Dim result As Integer
+        Dim mult As Long
+        Dim result As Long
 
         mult = 1
         result = 0

@@ -13,6 +13,7 @@ Public Class GeneralTests
     Public Sub ByteOrderConversions()
         Assert.Equal(Chr(2) & Chr(1) & Chr(0) & Chr(0), clsGeneral.dec2longstring(258))
         Assert.Equal(258, clsGeneral.string2dec(Chr(1) & Chr(2)))
+        Assert.Equal(2147483648L + 258, clsGeneral.string2dec(Chr(128) & Chr(0) & Chr(1) & Chr(2)))
     End Sub
 
     <Fact>
