@@ -99,12 +99,13 @@ Public Class frmLog
                 sType = sDate.PadRight(34, " "c) & "  " & sMessageType.PadRight(10, " "c) & sText
 
                 ' Opened and closed for each line, so the file holds no lock between messages. Any
-                ' write error is swallowed and the row still shows.
+                ' write error is swallowed, the file is closed and the row still shows.
                 FileOpen(CInt(fhandle_log), TraceApplication.appPath & "RemoteAgentServerLog.txt", OpenMode.Append, OpenAccess.Write)
                 PrintLine(CInt(fhandle_log), sType)
                 FileClose(CInt(fhandle_log))
 
             Catch ex As Exception
+                FileClose(CInt(fhandle_log))
 
             End Try
         End If
@@ -240,6 +241,7 @@ Public Class frmLog
                 FileClose(fhandle)
             Catch ex As Exception
                 lblJournal.Text = "Error: " & ex.Message
+                FileClose(fhandle)
             End Try
         Else
             'Cancelled
