@@ -45,7 +45,8 @@ Public Class clsGeneral
             getIPAddress = "0.0.0.0"
             Try
                 Dim ipEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(strhostname)
-                getIPAddress = CType(ipEntry.AddressList.GetValue(0), System.Net.IPAddress).ToString()
+                ' The first IPv4 address, the only kind that the callers can use.
+                getIPAddress = Array.Find(ipEntry.AddressList, Function(a) a.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork).ToString()
 
             Catch
             End Try
