@@ -38,7 +38,7 @@ Public Class clsGeneral
 
         arrTXT = Split(strhostname, ".")
 
-        ' Is it an IP-Address: four parts, all of them digits
+        ' Is it an IP-Address: four parts that, without the dots, read as a number
         If UBound(arrTXT) = 3 AndAlso IsNumeric(Replace(strhostname, ".", "")) Then 'IP-Address
             getIPAddress = Trim(strhostname)
         Else
