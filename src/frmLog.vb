@@ -42,7 +42,7 @@ Public Class frmLog
         'message type
         'Text
         Dim lstviewitem1 As New System.Windows.Forms.ListViewItem
-        Dim sType As String
+        Dim sLogLine As String
         Dim sText As String
         Dim sMessageType As String
         Dim sDate As String
@@ -96,12 +96,12 @@ Public Class frmLog
                 ' Fixed-width line for the text log. For example, "TCP" is padded with 7 spaces to
                 ' 10 characters. PadRight never cuts longer values, so long dates or types shift
                 ' the columns.
-                sType = sDate.PadRight(34, " "c) & "  " & sMessageType.PadRight(10, " "c) & sText
+                sLogLine = sDate.PadRight(34, " "c) & "  " & sMessageType.PadRight(10, " "c) & sText
 
                 ' Opened and closed for each line, so the file holds no lock between messages. Any
                 ' write error is swallowed, the file is closed and the row still shows.
                 FileOpen(CInt(fhandle_log), TraceApplication.appPath & "RemoteAgentServerLog.txt", OpenMode.Append, OpenAccess.Write)
-                PrintLine(CInt(fhandle_log), sType)
+                PrintLine(CInt(fhandle_log), sLogLine)
                 FileClose(CInt(fhandle_log))
 
             Catch ex As Exception
