@@ -5,7 +5,7 @@ Public Class frmLog
     ''' ascending.
     ''' </summary>
     Private sortColumn As Integer = -1
-    Private fhandle_log As Long
+    Private fhandle_log As Integer
 
     Structure struclogItem
         Dim Type As String
@@ -100,12 +100,12 @@ Public Class frmLog
 
                 ' Opened and closed for each line, so the file holds no lock between messages. Any
                 ' write error is swallowed, the file is closed and the row still shows.
-                FileOpen(CInt(fhandle_log), TraceApplication.appPath & "RemoteAgentServerLog.txt", OpenMode.Append, OpenAccess.Write)
-                PrintLine(CInt(fhandle_log), sLogLine)
-                FileClose(CInt(fhandle_log))
+                FileOpen(fhandle_log, TraceApplication.appPath & "RemoteAgentServerLog.txt", OpenMode.Append, OpenAccess.Write)
+                PrintLine(fhandle_log, sLogLine)
+                FileClose(fhandle_log)
 
             Catch ex As Exception
-                FileClose(CInt(fhandle_log))
+                FileClose(fhandle_log)
 
             End Try
         End If
