@@ -209,7 +209,7 @@ Public Class frmLog
 
     End Sub
 
-    Private Sub cmdDecryptJournal_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDecryptJournal.Click
+    Private Sub cmdDecryptJournal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDecryptJournal.Click
         Dim strFilename As String
         Dim intLine As Integer = 0
         OpenFileDialog1.InitialDirectory = appPathData
