@@ -54,7 +54,6 @@ Module TraceApplication
             myIP = clsGeneral.IPAddress2Long("127.0.0.1")
         End If
 
-        EndpointServer = Nothing
         ' The agent listens on the fixed port 2621.
         EndpointServer = New IPEndPoint(myIP, 2621)
 
@@ -66,8 +65,6 @@ Module TraceApplication
         Catch
 
         End Try
-        receivingUdpClient = Nothing
-        UDPReplyThread = Nothing
 
         receivingUdpClient = New UdpClient()
         UDPReplyThread = New Thread(AddressOf UDPReply)
@@ -90,8 +87,7 @@ Module TraceApplication
         Dim Receivebytes() As Byte
         Dim xReceiveString As String
         Dim xParts() As String
-        Dim remotercv As IPEndPoint = New IPEndPoint(IPAddress.Any, 0)
-        remotercv = EndpointServer
+        Dim remotercv As IPEndPoint = EndpointServer
 
         ' The loop never exits, and every exception is swallowed so one bad datagram does not
         ' end the thread.
