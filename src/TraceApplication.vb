@@ -1,12 +1,12 @@
 Option Strict On
 Imports System.Net
-Imports System.net.Sockets
+Imports System.Net.Sockets
 Imports System.Threading
 
 Module TraceApplication
     Public gobjfrmLog As frmLog
     Public appPath As String = System.AppDomain.CurrentDomain.BaseDirectory
-    Public appPathData As String = System.AppDomain.CurrentDomain.BaseDirectory + "Data\"
+    Public appPathData As String = appPath + "Data\"
 
     Public receivingUdpClient As UdpClient
     Public UDPReplyThread As Thread
