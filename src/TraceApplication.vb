@@ -95,13 +95,12 @@ Module TraceApplication
             Try
                 Receivebytes = receivingUdpClient.Receive(remotercv)
                 xReceiveString = clsGeneral.Byte2String(Receivebytes)
-                ' The fields are Source, Senddate, Severity and message.
                 xParts = Split(xReceiveString, ",")
                 ' msg structure: Source,Senddate,Severity,message
                 Select Case xParts(0)
                     Case "TRACEDATA"
-                        ' The log entry is added before the check below, so a datagram with
-                        ' fewer than four fields is still logged.
+                        ' addLog reads all four fields, so a datagram with fewer is dropped
+                        ' there, and the loop goes on with the next.
                         ' The form's controls are changed on the form's own thread.
                         gobjfrmLog.Invoke(New MethodInvoker(Sub() gobjfrmLog.addLog(xParts)))
                         ' a log from remoteagent : inform user, if "Trace connected" fist log message
