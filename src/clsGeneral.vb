@@ -7,8 +7,8 @@ Public Class clsGeneral
     ''' <summary>
     ''' Direction values passed to AdaptCharacter.
     ''' </summary>
-    Public Const COMP2BP As Integer = (0)
-    Public Const BP2COMP As Integer = (1)
+    Public Const COMP2BP As Integer = 0
+    Public Const BP2COMP As Integer = 1
 
 
     Public Shared Function Mytrim(ByVal strInput As String) As String
@@ -188,32 +188,31 @@ Public Class clsGeneral
                 ' individual de-adaptation
 
                 Select Case Asc(xaktchar)
-                    ' The reverse mapping is written as offsets from 209, for example 209 + 30 =
-                    ' 239 for "ö" and 209 + 16 = 225 for "ä"; any code not listed passes through
+                    ' Each code back to its character; any code not listed passes through
                     ' unchanged.
-                    Case 209 + 30
+                    Case 239
                         xadaptchar = "ö"
-                    Case 209 + 29
+                    Case 238
                         xadaptchar = "ñ"
-                    Case 209 + 16
+                    Case 225
                         xadaptchar = "ä"
-                    Case 209 + 36
+                    Case 245
                         xadaptchar = "ü"
-                    Case 209 + 0
+                    Case 209
                         xadaptchar = "å"
-                    Case 209 + 1
+                    Case 210
                         xadaptchar = "Å"
-                    Case 209 + 2
+                    Case 211
                         xadaptchar = "Ä"
-                    Case 209 + 3
+                    Case 212
                         xadaptchar = "Ü"
-                    Case 209 + 4
+                    Case 213
                         xadaptchar = "æ"
-                    Case 209 + 5
+                    Case 214
                         xadaptchar = "Æ"
-                    Case 209 + 6
+                    Case 215
                         xadaptchar = "Ä"
-                    Case 209 + 11
+                    Case 220
                         xadaptchar = "Ö"
 
                 End Select
