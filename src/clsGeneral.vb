@@ -93,17 +93,14 @@ Public Class clsGeneral
     Public Shared Function StringMerge(ByVal SmallStrings() As String) As String
         Dim lngIndex As Long
         Dim strResult As String
-        Dim strAktSmallString As String
 
         strResult = ""
-        strAktSmallString = ""
 
 
         For lngIndex = LBound(SmallStrings) To UBound(SmallStrings)
             strResult = strResult & SmallStrings(lngIndex)
         Next
-        strAktSmallString = strResult
-        StringMerge = strAktSmallString
+        StringMerge = strResult
     End Function
 
     Public Shared Function StringSplit(ByVal LargeString As String, ByVal PackageSize As Long) As String()
@@ -329,7 +326,6 @@ DefaultExit:
     Public Shared Function hex2string(ByVal strInput As String) As String
 
         Dim dummy As Short, dummyStr As String
-        Dim intMaxLen As Short
         Dim result As String
         Dim clearString As String
 
@@ -343,7 +339,6 @@ DefaultExit:
 
         ' Now calculate the String
         result = ""
-        intMaxLen = Len(clearString)
 
         ' After spaces are removed the text is read in pairs, so "41 42" gives "AB"; with an odd
         ' count the last single digit is converted alone.
@@ -404,16 +399,12 @@ DefaultExit:
     Public Shared Function string2hex(ByVal strInput As String) As String
 
         Dim dummy As Short, dummyStr As String
-        Dim intMaxLen As Short
         Dim result As String
-        Dim clearString As String
 
         result = ""
-        clearString = ""
 
         ' Now calculate the String
 
-        intMaxLen = Len(strInput)
         For dummy = 1 To Len(strInput)
 
             ' Each character becomes at least two hex digits plus a trailing space, so "AB" gives
@@ -424,9 +415,7 @@ DefaultExit:
 
         Next
 
-        clearString = result
-
-        Return clearString
+        Return result
 
     End Function
 
