@@ -138,7 +138,7 @@ Public Class clsGeneral
         Dim resultString As String
         Dim xaktchar As String
         Dim xadaptchar As String
-        Dim dummy As Integer
+        Dim intInd As Integer
 
         AdaptCharacter = gotString
         ' An empty input is returned unchanged.
@@ -146,8 +146,8 @@ Public Class clsGeneral
 
         resultString = ""
 
-        For dummy = 1 To Len(gotString)
-            xaktchar = Mid(gotString, dummy, 1)
+        For intInd = 1 To Len(gotString)
+            xaktchar = Mid(gotString, intInd, 1)
             xadaptchar = xaktchar
             If direction = COMP2BP Then
 
@@ -258,24 +258,24 @@ DefaultExit:
 
         Dim strArrString() As Char
         Dim arrbytes() As Byte
-        Dim dummy As Integer
+        Dim intInd As Integer
 
         strArrString = strBasis.ToCharArray
         ReDim arrbytes(UBound(strArrString))
 
-        For dummy = 0 To UBound(strArrString)
-            arrbytes(dummy) = Asc(strArrString(dummy))
+        For intInd = 0 To UBound(strArrString)
+            arrbytes(intInd) = Asc(strArrString(intInd))
         Next
         Return arrbytes
 
     End Function
 
     Public Shared Function Byte2String(ByVal bytes() As Byte) As String
-        Dim dummy As Integer
+        Dim intInd As Integer
         Dim strResult As String
         strResult = ""
-        For dummy = 0 To UBound(bytes)
-            strResult = strResult & Chr(bytes(dummy))
+        For intInd = 0 To UBound(bytes)
+            strResult = strResult & Chr(bytes(intInd))
         Next
         Return strResult
     End Function
@@ -325,16 +325,16 @@ DefaultExit:
 
     Public Shared Function hex2string(ByVal strInput As String) As String
 
-        Dim dummy As Short, dummyStr As String
+        Dim intInd As Short, strAktChar As String
         Dim result As String
         Dim clearString As String
 
         clearString = ""
 
         strInput = Trim(strInput)
-        For dummy = 1 To Len(strInput)
-            dummyStr = Mid(strInput, dummy, 1)
-            If Len(Trim(dummyStr)) > 0 Then clearString = clearString & dummyStr
+        For intInd = 1 To Len(strInput)
+            strAktChar = Mid(strInput, intInd, 1)
+            If Len(Trim(strAktChar)) > 0 Then clearString = clearString & strAktChar
         Next
 
         ' Now calculate the String
@@ -342,8 +342,8 @@ DefaultExit:
 
         ' After spaces are removed the text is read in pairs, so "41 42" gives "AB"; with an odd
         ' count the last single digit is converted alone.
-        For dummy = 1 To Len(clearString) Step 2
-            result = result & Chr(hex2dec(Mid(clearString, dummy, 2)))
+        For intInd = 1 To Len(clearString) Step 2
+            result = result & Chr(hex2dec(Mid(clearString, intInd, 2)))
         Next
 
         Return result
@@ -353,7 +353,7 @@ DefaultExit:
 
     Public Shared Function hex2dec(ByVal strInput As String) As Integer
 
-        Dim dummy As Short, lngMultipl As Integer, dummyStr As String, flag As Short
+        Dim intInd As Short, lngMultipl As Integer, strAktChar As String, flag As Short
         Dim trymult As Short
         Dim intMaxLen As Short
         Dim result As Integer
@@ -364,14 +364,14 @@ DefaultExit:
         strInput = Trim(strInput)
         intMaxLen = Len(strInput)
 
-        For dummy = intMaxLen To 1 Step -1
+        For intInd = intMaxLen To 1 Step -1
 
             flag = 0
-            dummyStr = UCase(Mid(strInput, dummy, 1))
-            Select Case dummyStr
+            strAktChar = UCase(Mid(strInput, intInd, 1))
+            Select Case strAktChar
 
                 Case "1", "2", "3", "4", "5", "6", "7", "8", "9", "0"
-                    trymult = Val(dummyStr)
+                    trymult = Val(strAktChar)
                 Case "A" : trymult = 10
                 Case "B" : trymult = 11
                 Case "C" : trymult = 12
@@ -398,20 +398,20 @@ DefaultExit:
 
     Public Shared Function string2hex(ByVal strInput As String) As String
 
-        Dim dummy As Short, dummyStr As String
+        Dim intInd As Short, strHex As String
         Dim result As String
 
         result = ""
 
         ' Now calculate the String
 
-        For dummy = 1 To Len(strInput)
+        For intInd = 1 To Len(strInput)
 
             ' Each character becomes at least two hex digits plus a trailing space, so "AB" gives
             ' "41 42 ".
-            dummyStr = Hex(Asc(Mid(strInput, dummy, 1)))
-            If Len(dummyStr) = 1 Then dummyStr = "0" & dummyStr
-            result = result & dummyStr & " "
+            strHex = Hex(Asc(Mid(strInput, intInd, 1)))
+            If Len(strHex) = 1 Then strHex = "0" & strHex
+            result = result & strHex & " "
 
         Next
 
@@ -486,17 +486,17 @@ DefaultExit:
 
         On Error Resume Next
 
-        Dim dummy As Integer
+        Dim intInd As Integer
         Dim mult As Long
         Dim result As Long
 
         mult = 1
         result = 0
 
-        For dummy = Len(strInput) To 1 Step -1
+        For intInd = Len(strInput) To 1 Step -1
             ' The last character has weight 1 and each earlier one 256 times more, so the two
             ' characters 1, 2 give 1*256 + 2 = 258.
-            result = result + (mult * Asc(Mid(strInput, dummy, 1)))
+            result = result + (mult * Asc(Mid(strInput, intInd, 1)))
             mult = mult * 256
         Next
 
